@@ -1,0 +1,3 @@
+Public Class mFrmRptPrint
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,92 @@
+' 代替: メーカー共通ライブラリのプリント範囲画面
+' 画面定義（項目・チェックボックス・ラジオボックス）から入力欄を作り、入力チェックとファンクションキーのイベントを返す。
+Imports Npgsql
+
+Public Class Frmプリント範囲
+    Inherits Form
+
+    Public Event Frmプリント範囲_ShownGo()
+    Public Event Frmプリント範囲_Disp_New_Go()
+    Public Event Frmプリント範囲_Out(ByVal e As Integer)
+    Public Event Frmプリント範囲_TxtIn(ByVal e As Integer)
+    Public Event Frmプリント範囲_Lost(ByVal e As Integer)
+    Public Event Frmプリント範囲_Got(ByVal e As Integer)
+    Public Event Frmプリント範囲_Txtchg(ByVal e As Integer)
+    Public Event Frmプリント範囲_Rbn1Chg(ByVal e As Integer)
+    Public Event Frmプリント範囲_Rbn2Chg(ByVal e As Integer)
+    Public Event Frmプリント範囲_Rbn3Chg(ByVal e As Integer)
+    Public Event Frmプリント範囲_Chk1Chg(ByVal e As Integer)
+    Public Event Frmプリント範囲_Chk2chg(ByVal e As Integer)
+
+    Public mstr画面定義_File As String
+    Public gudt項目Data() As 項目Data
+    Public gudtCommandData() As CommandData
+    Public gudtチェックボックス項目Data() As チェックボックス項目Data
+    Public gudtラジオボックス項目Data() As チェックボックス項目Data
+    Public mblnChk_Cancel As Boolean
+    Public mblnERR_On As Boolean
+    Public glngIni担当者 As Long
+    Public mcnnMate As NpgsqlConnection
+    Public gobjCommDB As ClsCommDB
+    Public Fkey(24) As Boolean
+
+    Public CntHP As New cntHaedPanel86.cntHaedPanel86
+    Public CntFP As New cntFkeyPanel86.cntFkeyPanel86
+    Public chk1_1 As New CheckBox
+    Public chk1_2 As New CheckBox
+
+    Public gFrm店舗選択 As New Frm店舗選択
+    Public gFrm部門選択 As New Frm部門選択
+    Public gFrm仕入選択 As New Frm仕入選択
+    Public gFrmメーカー選択 As New Frmメーカー選択
+    Public gFrm季節選択 As New Frm季節選択
+
+    Public WithEvents txt店舗From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt店舗To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt日付From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt年月日From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt年月日To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt年月日２From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt年月日２To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt大分類From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt大分類To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt分類From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt分類To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt部門From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt部門To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt仕入先From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt仕入先To As New NnsTextBox.NnsTextBox
+    Public WithEvents txtメーカーFrom As New NnsTextBox.NnsTextBox
+    Public WithEvents txtメーカーTo As New NnsTextBox.NnsTextBox
+    Public WithEvents txtクラスFrom As New NnsTextBox.NnsTextBox
+    Public WithEvents txtクラスTo As New NnsTextBox.NnsTextBox
+    Public WithEvents txt商品From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt商品To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt担当者From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt担当者To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt得意先From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt得意先To As New NnsTextBox.NnsTextBox
+    Public WithEvents txt委託From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt委託To As New NnsTextBox.NnsTextBox
+    Public WithEvents txtレポートFrom As New NnsTextBox.NnsTextBox
+    Public WithEvents txtレポートTo As New NnsTextBox.NnsTextBox
+    Public WithEvents txtレジFrom As New NnsTextBox.NnsTextBox
+    Public WithEvents txtレジTo As New NnsTextBox.NnsTextBox
+    Public WithEvents txt品番From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt品番to As New NnsTextBox.NnsTextBox
+    Public WithEvents txtカラーFrom As New NnsTextBox.NnsTextBox
+    Public WithEvents txtカラーTo As New NnsTextBox.NnsTextBox
+    Public WithEvents txtサイズFrom As New NnsTextBox.NnsTextBox
+    Public WithEvents txtサイズTo As New NnsTextBox.NnsTextBox
+    Public WithEvents txt季節From As New NnsTextBox.NnsTextBox
+    Public WithEvents txt季節To As New NnsTextBox.NnsTextBox
+
+    Public Sub subFkey_Function()
+    End Sub
+
+    Public Sub Sub店舗自由選択()
+    End Sub
+
+    Public Sub Sub季節自由選択()
+    End Sub
+End Class
