@@ -81,7 +81,42 @@ Public Class Frmプリント範囲
     Public WithEvents txt季節From As New NnsTextBox.NnsTextBox
     Public WithEvents txt季節To As New NnsTextBox.NnsTextBox
 
+    Public Sub New()
+        Me.Text = "プリント範囲"
+        Me.ClientSize = New Size(1010, 640)
+        Me.KeyPreview = True
+        Me.StartPosition = FormStartPosition.CenterScreen
+        CntHP.Dock = DockStyle.Top
+        CntHP.Height = 60
+        CntFP.Dock = DockStyle.Bottom
+        Me.Controls.Add(CntHP)
+        Me.Controls.Add(CntFP)
+        AddHandler CntFP.FkeyClick, AddressOf subFkey_Out
+    End Sub
+
+    Private Sub Frmプリント範囲_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        RaiseEvent Frmプリント範囲_ShownGo()
+        RaiseEvent Frmプリント範囲_Disp_New_Go()
+    End Sub
+
+    'ファンクションキー（F1～F12、Shift で F13～F24）
+    Private Sub Frmプリント範囲_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
+            subFkey_Out(e.KeyCode - Keys.F1 + 1 + If(e.Shift, 12, 0))
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub subFkey_Out(ByVal intKey As Integer)
+        If Fkey(intKey) Then RaiseEvent Frmプリント範囲_Out(intKey)
+    End Sub
+
+    '有効なキーだけボタンを使えるようにする
     Public Sub subFkey_Function()
+        Dim intI As Integer
+        For intI = 1 To 24
+            CntFP.btnF(intI).Enabled = Fkey(intI)
+        Next
     End Sub
 
     Public Sub Sub店舗自由選択()

@@ -10,10 +10,41 @@ Namespace cntFkeyPanel86
         Public mcntFPstrMsg As String
         Public mcntFPintPbar(1) As Integer
 
-        Public Sub mcntFP_Init()
+        Public btnF(24) As Button                   'キー毎のボタン（1～24）
+        Public Event FkeyClick(ByVal intKey As Integer)
+
+        Public Sub New()
+            Dim intI As Integer
+            Me.Height = 60
+            For intI = 1 To 24
+                btnF(intI) = New Button
+                With btnF(intI)
+                    .Tag = intI
+                    .Size = New Size(82, 28)
+                    .Location = New Point(4 + ((intI - 1) Mod 12) * 84, If(intI <= 12, 30, 0))
+                    AddHandler .Click, Sub(s, e) RaiseEvent FkeyClick(CInt(CType(s, Button).Tag))
+                End With
+                Me.Controls.Add(btnF(intI))
+            Next
         End Sub
 
+        Public Sub mcntFP_Init()
+            ReDim mcntFPintF_FUNC(24), mcntFPstrL_NAME(24), mcntFPstrB_NAME(24), mcntFPcolBColor(24), mcntFPcolFColor(24)
+        End Sub
+
+        '1:キー表示 5:メッセージ表示 6:進捗バー表示
         Public Sub cntsubFP_Disp(ByVal intMode As Integer)
+            Dim intI As Integer
+            Select Case intMode
+                Case 1
+                    For intI = 1 To 24
+                        With btnF(intI)
+                            .Text = mcntFPstrL_NAME(intI) & vbCrLf & mcntFPstrB_NAME(intI)
+                            .BackColor = If(mcntFPcolBColor(intI).IsEmpty, SystemColors.Control, mcntFPcolBColor(intI))
+                            .ForeColor = If(mcntFPcolFColor(intI).IsEmpty, SystemColors.ControlText, mcntFPcolFColor(intI))
+                        End With
+                    Next
+            End Select
         End Sub
     End Class
 End Namespace
