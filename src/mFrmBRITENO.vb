@@ -34,7 +34,6 @@ Partial Public Class mFrmBRITENO
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(104, 19)
         Me.ControlBox = False
-        Me.Enabled = False
         Me.ForeColor = System.Drawing.Color.White
         Me.KeyPreview = True
         Me.MaximizeBox = False
@@ -257,6 +256,8 @@ Partial Public Class mFrmBRITENO
 
         'XML項目情報読込
         subXml_画面定義_Read()
+        '画面定義が読めずに閉じた場合は以降の処理をしない（閉じた時点で共通オブジェクトは解放済み）
+        If Me.IsDisposed Then Exit Sub
 
         'システムマスター読込
         gobjSystm.subシステム_Clear_All()
@@ -296,6 +297,9 @@ Partial Public Class mFrmBRITENO
     Private Sub FrmBRITENO_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
         Dim intCtl As Integer
+
+        '起動中に閉じた場合（画面定義エラー）は何もしない
+        If Me.IsDisposed Then Exit Sub
 
         With gFrmプリント範囲
             ' Handlers are attached on every Shown event. Shown fires once per form instance, so

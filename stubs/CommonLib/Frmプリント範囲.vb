@@ -124,4 +124,20 @@ Public Class Frmプリント範囲
 
     Public Sub Sub季節自由選択()
     End Sub
+    ' Mono ではモーダル表示中に呼出し元フォームを閉じると Application.Run が終わらないため、
+    ' 表示中の呼出し元の終了要求は取り消し、ダイアログ終了後の呼出し元の Close に任せる
+    Public Shadows Function ShowDialog() As DialogResult
+        Dim lst As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot Me).ToList()
+        Dim hdl As FormClosingEventHandler = Sub(s, e) e.Cancel = True
+        For Each frm As Form In lst
+            AddHandler frm.FormClosing, hdl
+        Next
+        Try
+            Return MyBase.ShowDialog()
+        Finally
+            For Each frm As Form In lst
+                RemoveHandler frm.FormClosing, hdl
+            Next
+        End Try
+    End Function
 End Class
