@@ -186,6 +186,21 @@ Public Class 画面操作
         Return lst
     End Function
 
+    '指定の型の画面が開くのを待つ
+    Public Function Fnc画面待ち(ByVal strType As String) As Form
+        Dim frm As Form = Nothing
+        Assert.True(Fnc待ち(Function()
+                                frm = Fnc画面(strType)
+                                Return frm IsNot Nothing
+                            End Function), strType & " が開きません")
+        Return frm
+    End Function
+
+    '画面の子コントロールを名前で探してクリックする
+    Public Sub subクリック(ByVal frm As Form, ByVal strName As String)
+        subUI(Sub() CObj(frm.Controls.Find(strName, True)(0)).PerformClick())
+    End Sub
+
     'メッセージボックスを待ち、文言を返して閉じる
     Public Function Fncメッセージ() As String
         Dim frm As Form = Nothing
