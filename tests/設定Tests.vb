@@ -16,19 +16,35 @@ Public Class 設定Tests
         End Using
     End Function
 
+    'Shift+F5 で選択方法を選んで OK
+    Private Sub sub設定(ByVal ui As 画面操作, ByVal strRbn As String)
+        ui.subキー(17)
+        Dim frm As Form = ui.Fnc画面待ち("FrmBRITENO_設定")
+        ui.subクリック(frm, strRbn)
+        ui.subクリック(frm, "btnOK")
+        Assert.True(ui.Fnc待ち(Function() Not frm.Visible))
+    End Sub
+
     <Fact>
-    Public Sub 自由選択を選んでOKで店舗フラグ10を保存し範囲入力で1に戻す()
-        For Each strCase As String In {"rbn自由選択:0010", "rbn範囲入力:0001"}
-            Using ui As New 画面操作
-                ui.subキー(17)
-                Dim frm As Form = ui.Fnc画面待ち("FrmBRITENO_設定")
-                ui.subクリック(frm, Split(strCase, ":")(0))
-                ui.subクリック(frm, "btnOK")
-                Assert.True(ui.Fnc待ち(Function() Not frm.Visible))
-                ui.sub終了()
-            End Using
-            Assert.Equal(Split(strCase, ":")(1), Fnc店舗フラグ())
-        Next
+    Public Sub 自由選択を保存すると次の起動で店舗一覧を出し範囲入力に戻せる()
+        Using ui As New 画面操作
+            sub設定(ui, "rbn自由選択")
+            ui.sub終了()
+        End Using
+        Assert.Equal("0010", Fnc店舗フラグ())
+
+        Using ui As New 画面操作
+            Assert.True(ui.Fnc待ち(Function() gFrmプリント範囲.gFrm店舗選択.Visible), "店舗一覧が出ません")
+            ui.subUI(Sub() gFrmプリント範囲.gFrm店舗選択.btnOK.PerformClick())
+            sub設定(ui, "rbn範囲入力")
+            ui.sub終了()
+        End Using
+        Assert.Equal("0001", Fnc店舗フラグ())
+
+        Using ui As New 画面操作
+            Assert.True(ui.FncUI(Function() gFrmプリント範囲.txt店舗From.Visible And Not gFrmプリント範囲.gFrm店舗選択.Visible))
+            ui.sub終了()
+        End Using
     End Sub
 
     <Fact>

@@ -73,19 +73,6 @@ Public Module 試験共通
         End Using
     End Function
 
-    '画面定義ファイルの１項目を書き換える（無ければ一度起動して既定値で作らせる）
-    Public Sub sub画面定義変更(ByVal act変更 As Action(Of mFrmBRITENO.XmlData))
-        Dim serializer As New XmlSerializer(GetType(mFrmBRITENO.XmlData))
-        Dim udt As mFrmBRITENO.XmlData
-        Using sr As New StreamReader(gstr画面定義File, Shift_JIS)
-            udt = CType(serializer.Deserialize(sr), mFrmBRITENO.XmlData)
-        End Using
-        act変更(udt)
-        Using sw As New StreamWriter(gstr画面定義File, False, Shift_JIS)
-            serializer.Serialize(sw, udt)
-        End Using
-    End Sub
-
     '共通変数を起動前の状態に戻す（FormClosed で Nothing になるため）
     Public Sub sub共通変数初期化()
         gobjCommDB = New ClsCommDB : gobjTenpo = New ClsTenpo : gobjBumon = New ClsBumon
