@@ -101,26 +101,8 @@ Public Class ClsBumon
             dtb.Columns.Add("BUMON", GetType(Integer))
         End If
 
-        Using cmd As New NpgsqlCommand("SELECT tenpo FROM tenpo WHERE kaisya = @kaisya AND tenpo BETWEEN @from AND @to ORDER BY tenpo", mcnnMate)
-            cmd.Parameters.AddWithValue("kaisya", mintKaisya)
-            cmd.Parameters.AddWithValue("from", intTenpoFrom)
-            cmd.Parameters.AddWithValue("to", intTenpoTo)
-            Using dr As NpgsqlDataReader = cmd.ExecuteReader()
-                While dr.Read()
-                    lstTenpo.Add(CInt(dr(0)))
-                End While
-            End Using
-        End Using
-        Using cmd As New NpgsqlCommand("SELECT bumon FROM bumon WHERE kaisya = @kaisya AND bumon BETWEEN @from AND @to ORDER BY bumon", mcnnMate)
-            cmd.Parameters.AddWithValue("kaisya", mintKaisya)
-            cmd.Parameters.AddWithValue("from", intBumonFrom)
-            cmd.Parameters.AddWithValue("to", intBumonTo)
-            Using dr As NpgsqlDataReader = cmd.ExecuteReader()
-                While dr.Read()
-                    lstBumon.Add(CInt(dr(0)))
-                End While
-            End Using
-        End Using
+        Call subコード一覧("SELECT tenpo FROM tenpo WHERE kaisya = @kaisya AND tenpo BETWEEN @from AND @to ORDER BY tenpo", intTenpoFrom, intTenpoTo, lstTenpo)
+        Call subコード一覧("SELECT bumon FROM bumon WHERE kaisya = @kaisya AND bumon BETWEEN @from AND @to ORDER BY bumon", intBumonFrom, intBumonTo, lstBumon)
 
         If blnItemTenpo Then
             For Each intTenpo As Integer In lstTenpo
@@ -136,4 +118,18 @@ Public Class ClsBumon
         End If
         Return True
     End Function
+
+    '会社・範囲で絞ったコードの一覧
+    Private Sub subコード一覧(ByVal strSQL As String, ByVal intFrom As Integer, ByVal intTo As Integer, ByVal lst As List(Of Integer))
+        Using cmd As New NpgsqlCommand(strSQL, mcnnMate)
+            cmd.Parameters.AddWithValue("kaisya", mintKaisya)
+            cmd.Parameters.AddWithValue("from", intFrom)
+            cmd.Parameters.AddWithValue("to", intTo)
+            Using dr As NpgsqlDataReader = cmd.ExecuteReader()
+                While dr.Read()
+                    lst.Add(CInt(dr(0)))
+                End While
+            End Using
+        End Using
+    End Sub
 End Class
