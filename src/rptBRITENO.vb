@@ -118,10 +118,9 @@ Public Class rptBRITENO
 
     '店舗合計の客数は gdtbTenpoTotal の店舗の客数（なければ 0）
     Private Sub sub店舗合計_客数(ByVal rowGokei As DataRow)
-        Dim rowTenpo As DataRow = Nothing
+        Dim rowTenpo As DataRow = gdtbTenpoTotal.Rows.Find(rowGokei("TENPO"))
         Dim strP As String
 
-        If gdtbTenpoTotal.PrimaryKey.Length > 0 Then rowTenpo = gdtbTenpoTotal.Rows.Find(rowGokei("TENPO"))
         For j As Integer = 1 To 13
             strP = Format(j, "00")
             If rowTenpo Is Nothing Then
