@@ -136,6 +136,19 @@ Public Class 集計Tests
     End Sub
 
     <Fact>
+    Public Sub タイトルのフラグ1なら売上の無い部門も部門マスターから出す()
+        sub売上追加(20260410, 1, 10, 100, 0)
+        Using ui As New 画面操作                  '画面定義を作らせ、タイトルのフラグを 1 にする
+            ui.sub終了()
+        End Using
+        File.WriteAllText(gstr画面定義File, File.ReadAllText(gstr画面定義File, Shift_JIS).Replace("<Xmlタイトル>Dummy,           ,0000,", "<Xmlタイトル>Dummy,           ,0001,"), Shift_JIS)
+
+        Dim csv As String()() = FncCSV("2026/09/15")
+
+        Assert.Equal({"1,10,100", "1,20,0", "2,10,0", "2,20,0", "99999,10,100", "99999,20,0"}, csv.Skip(2).Select(Function(r) r(0) & "," & r(2) & "," & r(5)))
+    End Sub
+
+    <Fact>
     Public Sub 集計中に中止すると書出さない()
         sub売上追加(20260410, 1, 10, 100, 0)
         Using cnn As New NpgsqlConnection(Fnc接続文字列())
