@@ -21,10 +21,6 @@ Public Class プリント範囲Tests
                  End Function)
     End Sub
 
-    Private Function Fnc画面が開いている(ByVal strType As String) As Boolean
-        Return Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType().Name = strType AndAlso f.Visible)
-    End Function
-
     <Fact>
     Public Sub 入力エラーのままF8を押すとメッセージ17を出しCSVを作らない()
         Using ui As New 画面操作
@@ -33,7 +29,7 @@ Public Class プリント範囲Tests
             sub入力(ui, "txt部門From", "abc", "txt部門To")
             ui.subキー(8)
             Assert.Equal("入力エラーがあります。確認してください。", ui.Fncパネル文言())
-            Assert.False(ui.FncUI(Function() Fnc画面が開いている("DialogForm")), "保存ダイアログが出ています")
+            Assert.False(ui.FncUI(Function() ui.Fnc画面("DialogForm") IsNot Nothing), "保存ダイアログが出ています")
             ui.sub終了()
         End Using
     End Sub

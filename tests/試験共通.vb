@@ -73,6 +73,11 @@ Public Module 試験共通
         End Using
     End Function
 
+    'Mono のメッセージボックスの文言
+    Public Function Fncメッセージ文言(ByVal frm As Form) As String
+        Return CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm))
+    End Function
+
     '共通変数を起動前の状態に戻す（FormClosed で Nothing になるため）
     Public Sub sub共通変数初期化()
         gobjCommDB = New ClsCommDB : gobjTenpo = New ClsTenpo : gobjBumon = New ClsBumon
@@ -157,7 +162,8 @@ Public Class 画面操作
         subUI(Sub() gFrmプリント範囲.CntFP.btnF(intKey).PerformClick())
     End Sub
 
-    Private Function Fnc画面(ByVal strType As String) As Form
+    '開いている指定の型の画面（無ければ Nothing）
+    Public Function Fnc画面(ByVal strType As String) As Form
         For Each frm As Form In Application.OpenForms
             If frm.GetType().Name = strType AndAlso frm.Visible Then Return frm
         Next
@@ -190,13 +196,9 @@ Public Class 画面操作
 
     'メッセージボックスを待ち、文言を返して閉じる
     Public Function Fncメッセージ() As String
-        Dim frm As Form = Nothing
-        Assert.True(Fnc待ち(Function()
-                                frm = Fnc画面("MessageBoxForm")
-                                Return frm IsNot Nothing
-                            End Function), "メッセージが出ません")
+        Dim frm As Form = Fnc画面待ち("MessageBoxForm")
         Return FncUI(Function()
-                         Dim str As String = CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm))
+                         Dim str As String = Fncメッセージ文言(frm)
                          frm.Close()
                          Return str
                      End Function)
@@ -204,11 +206,7 @@ Public Class 画面操作
 
     '保存ダイアログにファイル名を入れて保存する（Nothing なら取消し）
     Public Sub sub保存(ByVal strFile As String)
-        Dim frm As Form = Nothing
-        Assert.True(Fnc待ち(Function()
-                                frm = Fnc画面("DialogForm")
-                                Return frm IsNot Nothing
-                            End Function), "保存ダイアログが出ません")
+        Dim frm As Form = Fnc画面待ち("DialogForm")
         subUI(Sub()
                   Dim btn As Button
                   If strFile Is Nothing Then

@@ -9,7 +9,7 @@ Public Module 試験起動
         AddHandler tmr.Tick, Sub()
                                  For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
                                      If frm.GetType().Name = "MessageBoxForm" Then
-                                         Console.WriteLine("MSG:" & CStr(frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)))
+                                         Console.WriteLine("MSG:" & Fncメッセージ文言(frm))
                                          frm.Close()
                                      ElseIf frm Is gFrmプリント範囲 AndAlso frm.Visible AndAlso Not blnF1 Then
                                          blnF1 = True

@@ -161,7 +161,7 @@ Public Class 集計Tests
                     Assert.True(ui.Fnc待ち(Function() gFrm集計明細.Visible), "集計中の画面が出ません")
                     ui.subUI(Sub() gFrm集計明細.CancelButton.PerformClick())
                     Assert.True(ui.Fnc待ち(Function() Not gFrm集計明細.Visible And gFrm集計明細.gblnCancel, 10), "中止できません")
-                    Assert.False(ui.Fnc待ち(Function() Application.OpenForms.Cast(Of Form).Any(Function(f) f.Visible And f.GetType().Name = "DialogForm"), 2))
+                    Assert.False(ui.Fnc待ち(Function() ui.Fnc画面("DialogForm") IsNot Nothing, 2))
                     ui.sub終了()
                 End Using
             End Using
