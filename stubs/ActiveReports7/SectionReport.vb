@@ -80,18 +80,13 @@ Namespace GrapeCity.ActiveReports
         Public ReadOnly Printer As New Printer
         Friend mblnLandscape As Boolean
 
-        '全ページを印刷する（PrinterName 空は既定のプリンター）
+        '全ページを印刷する（PrinterName 空は既定のプリンター。印刷ダイアログは呼出し元が使わないので出さない）
         Public Function Print(ByVal blnShowPrintDialog As Boolean, ByVal blnShowProgressDialog As Boolean) As Boolean
             Using pd As New PrintDocument
                 If Printer.PrinterName <> "" Then pd.PrinterSettings.PrinterName = Printer.PrinterName
                 '横向きは横長の用紙で指定（Mono では Landscape にすると２ページ目以降が回転する）
                 If mblnLandscape Then pd.DefaultPageSettings.PaperSize = New PaperSize("A4横", 1169, 827)
                 If Not blnShowProgressDialog Then pd.PrintController = New StandardPrintController
-                If blnShowPrintDialog Then
-                    Using dlg As New PrintDialog With {.Document = pd}
-                        If dlg.ShowDialog() <> DialogResult.OK Then Return False
-                    End Using
-                End If
                 Dim intPage As Integer = 0
                 AddHandler pd.PrintPage,
                     Sub(sender As Object, e As PrintPageEventArgs)

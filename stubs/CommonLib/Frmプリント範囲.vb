@@ -420,6 +420,7 @@ Public Class Frmプリント範囲
     Public Sub Sub季節自由選択()
         gFrm季節選択.Fnc自由選択(mcnnMate, CInt(Val(gobjCommDB.Xml初期設定.Xml会社)))
     End Sub
+
     ' Mono ではモーダル表示中に呼出し元フォームを閉じると Application.Run が終わらないため、
     ' 表示中の呼出し元の終了要求は取り消し、ダイアログ終了後の呼出し元の Close に任せる
     Public Shadows Function ShowDialog() As DialogResult
