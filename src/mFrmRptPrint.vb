@@ -24,7 +24,7 @@ Public Class mFrmRptPrint
             Case 2      '即印字
                 rpt.Document.Printer.PrinterName = Trim(gstrPrinterNm)
                 rpt.Document.Print(False, False)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK       '作業中の画面でなくても閉じる
                 Exit Sub
             Case 3      'ＰＤＦ
                 Dim pdf As New PdfExport

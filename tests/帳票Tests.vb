@@ -26,14 +26,10 @@ Public Class 帳票Tests
         Return (intBlock + 2) \ 3
     End Function
 
-    'プレビュー画面のビューアを待つ
+    'プレビュー画面が作業中になるのを待ち、そのビューアを返す
     Private Function Fncビューア(ByVal ui As 画面操作) As Viewer
-        Dim vw As Viewer = Nothing
-        Assert.True(ui.Fnc待ち(Function()
-                                  Dim frm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) TypeOf f Is mFrmRptPrint AndAlso f.Visible)
-                                  If frm IsNot Nothing Then vw = frm.Controls.OfType(Of Viewer)().First()
-                                  Return vw IsNot Nothing AndAlso vw.Document IsNot Nothing
-                              End Function), "プレビューが開きません")
+        Dim vw As Viewer = ui.Fnc画面待ち("mFrmRptPrint").Controls.OfType(Of Viewer)().First()
+        Assert.True(ui.Fnc待ち(Function() vw.Document IsNot Nothing), "プレビューが開きません")
         Return vw
     End Function
 

@@ -157,8 +157,9 @@ Public Class 画面操作
         Thread.Sleep(200)
     End Sub
 
-    'ファンクションキー（13～24 は Shift）をパネルのボタンで押す
+    'ファンクションキー（13～24 は Shift）をパネルのボタンで押す（利用者と同じく画面が作業中になってから）
     Public Sub subキー(ByVal intKey As Integer)
+        Assert.True(Fnc待ち(Function() Form.ActiveForm Is gFrmプリント範囲), "プリント範囲画面が作業中になりません")
         subUI(Sub() gFrmプリント範囲.CntFP.btnF(intKey).PerformClick())
     End Sub
 
@@ -179,12 +180,12 @@ Public Class 画面操作
         Return lst
     End Function
 
-    '指定の型の画面が開くのを待つ
+    '指定の型の画面が開いて作業中（アクティブ）になるのを待つ
     Public Function Fnc画面待ち(ByVal strType As String) As Form
         Dim frm As Form = Nothing
         Assert.True(Fnc待ち(Function()
                                 frm = Fnc画面(strType)
-                                Return frm IsNot Nothing
+                                Return frm IsNot Nothing AndAlso Form.ActiveForm Is frm
                             End Function), strType & " が開きません")
         Return frm
     End Function

@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# 試験・起動で使う私用の PostgreSQL と Xvfb を起動・停止する（source して使う）
+# 試験・起動で使う私用の PostgreSQL と Xvfb（ウィンドウマネージャー openbox 付き）を起動・停止する（source して使う）
 #   BRITENO_PGPORT   PostgreSQL のポート（既定 54329、ループバックのみ）
 #   BRITENO_DISPLAY  DISPLAY が無いときの Xvfb 画面（既定 :99）
 BRITENO_PGPORT=${BRITENO_PGPORT:-54329}
@@ -7,6 +7,7 @@ export BRITENO_PGPORT
 PG_BIN=/usr/lib/postgresql/15/bin
 STARTED_PG=""
 STARTED_X=""
+STARTED_WM=""
 
 # $1 = データフォルダ。新しいフォルダなら初期化してスキーマを１回だけ読み込む
 start_pg() {
@@ -31,10 +32,14 @@ start_x() {
     Xvfb "$DISPLAY" -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
     STARTED_X=$!
     sleep 1
+    openbox >/dev/null 2>&1 &
+    STARTED_WM=$!
+    sleep 1
   fi
 }
 
 stop_all() {
+  [ -n "$STARTED_WM" ] && kill "$STARTED_WM" 2>/dev/null || true
   [ -n "$STARTED_X" ] && kill "$STARTED_X" 2>/dev/null || true
   [ -n "$STARTED_PG" ] && runuser -u postgres -- "$PG_BIN/pg_ctl" -D "$STARTED_PG" -m fast stop >/dev/null 2>&1 || true
   [ -f "$ROOT/tools/cups.sh" ] && bash "$ROOT/tools/cups.sh" stop || true

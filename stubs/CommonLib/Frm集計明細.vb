@@ -134,7 +134,7 @@ Public Class Frm集計明細
         mcmd = Nothing
         gblnCancel = tsk.IsFaulted Or mblnStop
         If Not gblnCancel Then gudtOutTable_1 = dtb
-        Close()
+        DialogResult = DialogResult.OK              '作業中の画面でなくても閉じる（Close は他のモーダル画面が作業中だと無視される）
     End Sub
 
     Private Sub btn中止_Click(sender As Object, e As EventArgs) Handles btn中止.Click
