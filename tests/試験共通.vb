@@ -109,6 +109,8 @@ Public Class 画面操作
                                       Application.SetUnhandledExceptionMode(UnhandledExceptionMode.ThrowException)
                                   Catch ex As InvalidOperationException
                                   End Try
+                                  'Mono は画面処理中の例外を表示するだけなので、ここで受け取る
+                                  AddHandler Application.ThreadException, AddressOf subUI例外
                                   mctl = New Control
                                   mctl.CreateControl()
                                   Dim h = mctl.Handle
@@ -117,6 +119,8 @@ Public Class 画面操作
                                   mFrmBRITENO.Main()
                               Catch ex As Exception
                                   mex = ex
+                              Finally
+                                  RemoveHandler Application.ThreadException, AddressOf subUI例外
                               End Try
                           End Sub)
         mthd.SetApartmentState(ApartmentState.STA)
@@ -124,6 +128,10 @@ Public Class 画面操作
         mthd.Start()
         mevt.WaitOne()
         If blnDialog待ち Then Assert.True(Fnc待ち(Function() gFrmプリント範囲 IsNot Nothing AndAlso gFrmプリント範囲.Visible), "プリント範囲画面が開きません")
+    End Sub
+
+    Private Sub subUI例外(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
+        If mex Is Nothing Then mex = e.Exception
     End Sub
 
     Public ReadOnly Property 終了済み As Boolean
