@@ -16,7 +16,6 @@ Partial Public Class mFrmBRITENO
         ' ends with a comma, so the row ends with one too.
         Dim strLINE As String       'LINE Data
         Dim i As Integer
-        Dim intPtn As Integer
 
         strLINE = ""
         '----------------------------------------------------------------------
@@ -27,8 +26,7 @@ Partial Public Class mFrmBRITENO
         strLINE = strLINE & gudt帳票ヘッダー項目Data(2).mstrHeaderNm3 & ","
         strLINE = strLINE & gudt帳票ヘッダー項目Data(2).mstrHeaderNm4 & ","
 
-        Dim lngメンバー As Integer = 1
-        With gudt帳票ヘッダー項目Data(lngメンバー)
+        With gudt帳票ヘッダー項目Data(1)
 
             For i = 1 To 12
 

@@ -91,10 +91,7 @@ Partial Public Class mFrmBRITENO
     Private Function subPDFFile_Out() As Integer
         ' Returns the write status: 0 written, 1 cancelled, 2 error; any other value shows message
         ' 20.
-        Dim strPDFName As String
-        Dim intRtn As Integer           '出力先（0:パスなし・１：パスあり・99:中止）
         Dim intSts As Integer           '書込状況（0:正常・1:キャンセル）
-        Dim strFlNm As String           'ファイル名
 
         ' Full-width and half-width spaces are removed from the header title for both the dialog
         ' title and the file name; the name is the title, "_", the program ID and ".PDF".
@@ -104,7 +101,6 @@ Partial Public Class mFrmBRITENO
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        strFlNm = gobjCommDB.mstrCSV_Write_File_Name
         intSts = gobjCommDB.mintCSV_Write_Status
 
         If intSts = 0 Then                                      '正常終了
@@ -145,13 +141,10 @@ Partial Public Class mFrmBRITENO
         ' months of last year, inventory loss for type 1, then the sort. Returns False on cancel,
         ' on a failed customer count read or when no rows remain.
         Dim blnRtn As Boolean       '戻り値
-        Dim cntR As Integer
         Dim intLCnt As Integer
         Dim strSort As String                   'ソート条件項目
 
         Dim intProsessCnt As Integer
-        Dim subTotal As String  '小計キー
-        Dim indexTotal As String
         Dim drv As DataView
         Dim rowV As DataRowView
         Dim dtbSort As DataTable

@@ -372,11 +372,7 @@ Partial Public Class mFrmBRITENO
     End Sub
 
     Public Sub gFrmプリント範囲_TxtIn(ByVal e As Integer)
-        Dim intIdx As Integer
-
-        intIdx = e
-
-        Select Case intIdx
+        Select Case e
 
             Case Else
                 '###未定
@@ -440,12 +436,8 @@ Partial Public Class mFrmBRITENO
     End Sub
 
     Public Sub gFrmプリント範囲_TxtChg(ByVal e As Integer)
-        Dim intIdx As Integer
-
         With gFrmプリント範囲
-            intIdx = e
-
-            Select Case intIdx
+            Select Case e
 
                 Case Else
                     '###未定
@@ -458,8 +450,6 @@ Partial Public Class mFrmBRITENO
     End Sub
 
     Public Sub gFrmプリント範囲_Lost(ByVal e As Integer)
-        Dim intIdx As Integer
-
         ' This can fire after the form has been released, so it returns early when the form is
         ' Nothing.
         If gFrmプリント範囲 Is Nothing Then Exit Sub
@@ -467,9 +457,7 @@ Partial Public Class mFrmBRITENO
         With gFrmプリント範囲
             If .mblnChk_Cancel = False Then
                 'キャンセルボタンがクリックされていない場合
-                intIdx = e
-
-                Select Case intIdx
+                Select Case e
 
                     Case Else
                         '###未定
@@ -592,7 +580,6 @@ Partial Public Class mFrmBRITENO
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
 
-        Dim strSave_File_Name As String
         Dim intStatus As Integer
 
         With gobjCommDB
@@ -619,7 +606,6 @@ Partial Public Class mFrmBRITENO
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strSave_File_Name = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         ' Only status 0 writes data. Statuses 1, 2 and any others each show their own message (21,
